@@ -555,7 +555,9 @@ Public Class Form1
         ' A network-deployed copy keeps its resources in the deployment data directory, not next
         ' to the executable.
         If My.Application.IsNetworkDeployed Then
-            file = System.IO.Path.Combine(My.Application.Deployment.DataDirectory, "Resources\DigiFlawFinder.html")
+            ' Late bound, so this handler also compiles where System.Deployment has no
+            ' ApplicationDeployment (Mono); it is only reached on a network-deployed copy.
+            file = System.IO.Path.Combine(CObj(My.Application).Deployment.DataDirectory, "Resources\DigiFlawFinder.html")
         Else
             file = System.IO.Path.Combine(Application.StartupPath, "Resources\DigiFlawFinder.html")
         End If

@@ -777,11 +777,11 @@ Module digiflawfinder
             Next hat
 
             ' Cuts the name out of Form1.Text by skipping "DigiFlawFinder: " (16 characters) and
-            ' dropping the last 14 characters of the title. Backslashes and spaces are then
-            ' replaced so the result forms a single file name.
+            ' dropping the last 14 characters of the title. Directory separators and spaces are
+            ' then replaced so the result forms a single file name.
             grid_filename = Mid(Form1.Text, Len(file_root) + 3, Len(Form1.Text) - Len(file_root) - 16)
 
-            grid_filename = Replace(grid_filename, "\", "_")
+            grid_filename = Replace(grid_filename, IO.Path.DirectorySeparatorChar, "_")
             grid_filename = Replace(grid_filename, " ", "_")
             ' make_directory also moves the current directory to Documents\DigiFlawFinder.
             make_directory("html")
@@ -1818,23 +1818,23 @@ Module digiflawfinder
     End Sub
 
     ''' <summary>
-    ''' Returns the text after the last backslash, or the whole name when there is none. Example:
-    ''' "C:\a\b.wav" gives "b.wav".
+    ''' Returns the text after the last directory separator, or the whole name when there is none.
+    ''' Example: "C:\a\b.wav" gives "b.wav".
     ''' </summary>
     Function file_shorten(fn As String) As String
 
 
         Dim ppos As Integer
 
-        ppos = InStrRev(fn, "\")
+        ppos = InStrRev(fn, IO.Path.DirectorySeparatorChar)
 
         file_shorten = Mid(fn, ppos + 1, Len(fn) - ppos)
 
     End Function
     ''' <summary>
     ''' Keeps the last three path parts: "C:\music\album\disc1\t01.wav" gives "album\disc1\t01.wav".
-    ''' Shorter paths lose only the part before the first backslash, so "C:\a\x.wav" gives
-    ''' "a\x.wav".
+    ''' Shorter paths lose only the part before the first directory separator, so "C:\a\x.wav"
+    ''' gives "a\x.wav".
     ''' </summary>
     Function file_shorten_1(fn As String) As String
 
@@ -1844,19 +1844,19 @@ Module digiflawfinder
         Dim ppos_2 As Integer
 
 
-        ppos = InStrRev(fn, "\")
+        ppos = InStrRev(fn, IO.Path.DirectorySeparatorChar)
 
         Try
-            ' InStrRev throws for a start position of 0, which happens when the last backslash is
+            ' InStrRev throws for a start position of 0, which happens when the last separator is
             ' the first character; the Try then leaves ppos_1 at 0.
-            ppos_1 = InStrRev(fn, "\", ppos - 1)
+            ppos_1 = InStrRev(fn, IO.Path.DirectorySeparatorChar, ppos - 1)
         Catch ex As Exception
 
         End Try
 
         If ppos_1 > 0 Then
             Try
-                ppos_2 = InStrRev(fn, "\", ppos_1 - 1)
+                ppos_2 = InStrRev(fn, IO.Path.DirectorySeparatorChar, ppos_1 - 1)
             Catch ex As Exception
 
             End Try
@@ -2375,12 +2375,17 @@ Module digiflawfinder
                 y_test = 1000
             End If
 
-            If Math.Abs(right_sample) < 200 Then
-                temp_sec = 0
-                y_test = 16
+            If j2 = 0 Then
+                If Math.Abs(right_sample) < 200 Then
+                    temp_sec = 0
+                    y_test = 16
+                Else
+                    temp_sec = 0
+                    y_test = 8
+                End If
             Else
-                temp_sec = 0
-                y_test = 8
+                temp_sec = horz_value(j) * j2
+
             End If
 
             Do Until y_i = 0 Or i0 > y_test
@@ -3277,7 +3282,7 @@ Module digiflawfinder
 
                     Case "-p"
 
-                        If Val(g(2, 6)) > 0 Then
+                        If Val(g(2, 5)) > 0 Then
                             g_flag(0) = 1
                         End If
 
@@ -3352,11 +3357,10 @@ Module digiflawfinder
         End If
 
         ' Reuses the colon position found in t1; both strings come from fmt_time, so the colon is
-        ' the fourth character in each. Only as many characters as follow the colon in t1 are
-        ' read, so only the whole seconds of the track length count. Example: a track length of
-        ' "004:10.5000" gives 250, and a flaw at 249.3 s lasting 0.01 s ends 0.69 s before it and
-        ' is flagged.
-        pto_2 = Val(Mid(t_end, 1, ptr - 1)) * 60 + Val(Mid(t_end, ptr + 1, Len(t1) - ptr))
+        ' the fourth character in each. Everything after the colon is read, so the whole track
+        ' length counts. Example: a track length of "004:10.5000" gives 250.5, and a flaw at
+        ' 249.3 s lasting 0.01 s ends 1.19 s before it and is not flagged.
+        pto_2 = Val(Mid(t_end, 1, ptr - 1)) * 60 + Val(Mid(t_end, ptr + 1, Len(t_end) - ptr))
 
 
         If pto_2 - pto_1 < flag_track_boundary Then
