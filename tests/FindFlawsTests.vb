@@ -10,8 +10,7 @@ Public Class FindFlawsTests
         make_wav(folder, "t02.wav", flawed())
         on_ui(Sub()
                   forms().Form1.Show()
-                  call_private(forms().Form1, "ListBox1_DragDrop", forms().Form1.ListBox1,
-                               New DragEventArgs(New DataObject(DataFormats.FileDrop, {folder}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+                  drop(folder)
                   forms().Form1.findflaws.PerformClick()
                   Assert.Equal("DigiFlawFinder: disc1 (d)", forms().Form1.Text)
                   rows = grid_rows("disc1")

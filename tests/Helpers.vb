@@ -113,6 +113,22 @@ Module helpers
     End Sub
 
     ''' <summary>
+    ''' Drops the paths onto Form1's file list, as dragging them there does.
+    ''' </summary>
+    Sub drop(ParamArray paths() As String)
+        call_private(forms().Form1, "ListBox1_DragDrop", forms().Form1.ListBox1,
+                     New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+    End Sub
+
+    ''' <summary>
+    ''' A .bat for the command line: here an executable shell script running command.
+    ''' </summary>
+    Sub write_bat(path As String, command As String)
+        IO.File.WriteAllText(path, "#!/bin/sh" & vbLf & command & vbLf)
+        Process.Start("chmod", "+x " & path).WaitForExit()
+    End Sub
+
+    ''' <summary>
     ''' A new empty folder for one test's files.
     ''' </summary>
     Function scratch(name As String) As String

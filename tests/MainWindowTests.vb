@@ -13,11 +13,6 @@ Public Class MainWindowTests
               End Sub)
     End Sub
 
-    Private Sub drop(ParamArray paths() As String)
-        call_private(forms().Form1, "ListBox1_DragDrop", forms().Form1.ListBox1,
-                     New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
-    End Sub
-
     <Fact>
     Public Sub dropped_folders_and_files_are_added_sorted_without_duplicates()
         Dim folder As String = scratch("drop")
@@ -107,8 +102,7 @@ Public Class MainWindowTests
         IO.Directory.CreateDirectory(folder)
         IO.Directory.CreateDirectory(copy_to)
         wav = make_wav(folder, "t01.wav", tone(4410))
-        IO.File.WriteAllText(bat, "#!/bin/sh" & vbLf & "touch " & work & "/bat_ran" & vbLf)
-        Process.Start("chmod", "+x " & bat).WaitForExit()
+        write_bat(bat, "touch " & work & "/bat_ran")
         on_ui(Sub()
                   set_args(wav, work & "/missing", log, bat, "-nc", folder, copy_to)
                   forms().Form1.Show()
@@ -144,8 +138,7 @@ Public Class MainWindowTests
         IO.Directory.CreateDirectory(folder)
         make_wav(folder, "t01.wav", tone(4410))
         ' the spawned copy keeps its window open (-nc), so its .bat ends it
-        IO.File.WriteAllText(bat, "#!/bin/sh" & vbLf & "kill $PPID" & vbLf)
-        Process.Start("chmod", "+x " & bat).WaitForExit()
+        write_bat(bat, "kill $PPID")
         run.Arguments = """" & GetType(Form1).Assembly.Location & """ -sp """ & folder & """ """ & bat & """"
         run.UseShellExecute = False
         run.EnvironmentVariables("HOME") = home
