@@ -112,6 +112,7 @@ Public Class Form2
                 s = s & "WshShell.SendKeys """ & sk1 & """" & Chr(13) & Chr(10)
                 s = s & "WshShell.SendKeys """ & st1 & sk2 & """" & Chr(13) & Chr(10)
                 s = s & "WshShell.SendKeys """ & st2 & sk3 & """" & Chr(13) & Chr(10)
+                make_directory("log")
                 Try
                     System.IO.File.WriteAllText(fnam, s)
                 Catch ex As Exception

@@ -146,7 +146,6 @@ Public Class GridTests
                   ' the editor's window, found by the grid file's name; the keys go through the script
                   editor.Text = "t01.wav"
                   editor.Show()
-                  make_directory("log")
                   settings().waveditor = "cooledit"
                   settings().alternate_sendkeys = -1
                   messages.Clear()
