@@ -73,9 +73,10 @@ Public Class Form1
         For Each arg As String In My.Application.CommandLineArgs
             If (Len(arg) > 4) Then ' directory, .bat or .txt
                 ' Only arguments longer than 4 characters are passed on, each wrapped in quotes so
-                ' paths with spaces stay whole. The prefix starts with -nc and leaves out -sp and
-                ' -sfw, so the spawned copy stays open and does not spawn again.
-                command_line_prefix = command_line_prefix & " " & qt & arg & qt ' keep the relevant command line options 
+                ' paths with spaces stay whole; trailing backslashes are doubled so the closing quote
+                ' is not escaped. The prefix starts with -nc and leaves out -sp and -sfw, so the
+                ' spawned copy stays open and does not spawn again.
+                command_line_prefix = command_line_prefix & " " & qt & arg & Mid(arg, Len(arg.TrimEnd("\"c)) + 1) & qt ' keep the relevant command line options 
                 ' Takes the last 4 characters. The argument is longer than 4 here, so the start
                 ' position is at least 2.
                 Select Case Mid(arg, Len(arg) - 3, 4)

@@ -35,8 +35,9 @@ Public Class Form2
         st2 = ""
         jtim = InStr(1, Me.Text, " Time: ")
         If jtim > 0 Then
-            ' Expects two-digit minutes right after " Time: ", then seconds: "... Time: 03:25.40"
-            ' gives 3*60+25.4 = 205.4. Val stops at the first non-numeric character.
+            ' Expects three-digit minutes right after " Time: ", as fmt_time writes them, then
+            ' seconds: "... Time: 003:25.4000" gives 3*60+25.4 = 205.4. Val stops at the first
+            ' non-numeric character.
             time2 = Val(Mid(Me.Text, jtim + 7, Len(Me.Text) - jtim - 14)) * 60 + Val(Mid(Me.Text, jtim + 11, Len(Me.Text) - jtim - 10))
         End If
         ' Prefers the channel whose side of the grid was last entered (columns 1-8 left, 9-16
@@ -117,8 +118,8 @@ Public Class Form2
                     System.IO.File.WriteAllText(fnam, s)
                 Catch ex As Exception
                     MsgBox("could not write to file: " & fnam)
+                    Exit Sub
                 End Try
-                ' Runs even if the write failed, starting whatever script is already at fnam.
                 Process.Start(fnam)
             Else
                 My.Computer.Keyboard.SendKeys(sk1)

@@ -6,12 +6,12 @@ Module digiflawfinder
     ' ====================================================
     '
 
-    Public Const g_html_head1 As String = "<g_html><head><title>"
+    Public Const g_html_head1 As String = "<html><head><title>"
     Public Const g_html_head2 As String = "</title></head><body bgcolor=#FFFFF0>"
     Public Const g_html_link1 As String = "<A HREF="""
     Public Const g_html_link2 As String = """>"
     Public Const g_html_link3 As String = "</A>"
-    Public Const g_html_trailer As String = "</body></g_html>"
+    Public Const g_html_trailer As String = "</body></html>"
     Public Const g_html_hr As String = "<HR>"
     Public Const g_html_br As String = "<BR>"
     Public Const g_html_p As String = "<P>" 'newest browsers now start new line on opening p tag and end previous line
@@ -482,6 +482,8 @@ Module digiflawfinder
 
                 Dim fss As New System.IO.FileStream(fn(fn_cnt), System.IO.FileMode.Open, System.IO.FileAccess.Read)
                 Dim brr As New System.IO.BinaryReader(fss)
+                ' Closes the file on every way out of this block, the refusals below included.
+                Using fss_closer As System.IO.FileStream = fss
 
 
                 '
@@ -645,10 +647,10 @@ Module digiflawfinder
                                 fb_byte(3) = brr.ReadByte
                                 fe = fe + 4
 
-                                ' Cancel and progress are checked only when fe is an exact
-                                ' multiple of 100000. DoEvents lets the form handle a cancel
-                                ' click.
-                                If fe Mod 100000 = 0 Then
+                                ' Cancel and progress are checked once in every 100000 bytes
+                                ' of fe, whatever header bytes came before the data. DoEvents
+                                ' lets the form handle a cancel click.
+                                If fe Mod 100000 < 4 Then
 
 
                                     ' Leaving here writes no report.
@@ -731,6 +733,7 @@ Module digiflawfinder
 
                 brr = Nothing
                 fss = Nothing
+                End Using
 
                 ' A file without audio stops the whole run.
                 If data_chunk_length(fn_cnt) = 0 Then
@@ -3565,7 +3568,7 @@ Module digiflawfinder
                 My.Computer.FileSystem.CopyFile(file_html, copy_dgf_html_to_folder & "\" & file_root & "-" & get_just_filename(file_html), True)
 
             Catch ex As Exception
-
+                display_msgbox("could not copy report to: " & copy_dgf_html_to_folder)
             End Try
 
         End If

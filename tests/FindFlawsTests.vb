@@ -87,24 +87,41 @@ Public Class FindFlawsTests
               End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Makes the fmt chunk of a .wav 18 bytes long, as some editors write it.
+    ''' </summary>
+    Private Function with_fmt_extension(path As String) As String
+        Dim bytes As New List(Of Byte)(IO.File.ReadAllBytes(path))
+        bytes.InsertRange(36, New Byte(1) {})
+        bytes(16) = 18
+        bytes.RemoveRange(4, 4)
+        bytes.InsertRange(4, BitConverter.GetBytes(bytes.Count - 4))
+        IO.File.WriteAllBytes(path, bytes.ToArray())
+        Return path
+    End Function
+
     <Fact>
     Public Sub cancel_and_closing_the_window_stop_the_find_without_a_report()
-        Dim wav As String = make_wav(scratch("cancel"), "t01.wav", tone(88200))
+        Dim folder As String = scratch("cancel")
+        Dim wav As String = make_wav(folder, "t01.wav", tone(88200))
+        Dim wav_fmt_18 As String = with_fmt_extension(make_wav(folder, "t02.wav", tone(88200)))
         on_ui(Sub()
                   Dim stopper As New Timer()
-                  Dim stop_find As Action
+                  Dim stop_find As Action = Nothing
+                  Dim cancel_click As Action = Sub() forms().Form1.cancel.PerformClick()
                   stopper.Interval = 1
                   AddHandler stopper.Tick, Sub()
                                                stopper.Stop()
                                                stop_find()
                                            End Sub
-                  For Each stop_find In New Action() {Sub() forms().Form1.cancel.PerformClick(), Sub() forms().Form1.Close()}
-                      choose("cancelled (d)", wav)
+                  For Each c In {Tuple.Create(cancel_click, wav), Tuple.Create(cancel_click, wav_fmt_18), Tuple.Create(New Action(Sub() forms().Form1.Close()), wav)}
+                      stop_find = c.Item1
+                      choose("cancelled (d)", c.Item2)
                       stopper.Start()
                       forms().Form1.findflaws.PerformClick()
                       Assert.False(IO.File.Exists(IO.Path.Combine(dff_folder("html"), "cancelled.html")))
                   Next
-                  Assert.Equal({"Confirm Cancel Find"}, messages)
+                  Assert.Equal({"Confirm Cancel Find", "Confirm Cancel Find"}, messages)
               End Sub)
     End Sub
 
