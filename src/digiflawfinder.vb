@@ -251,7 +251,7 @@ Module digiflawfinder
         Dim time_point_left As Long
         Dim time_point_right As Long
         Dim col_flag() As Integer
-        Dim ggg As Long
+        Dim col As Long
         Dim temp_val As String
         Dim run_time As String
         Dim grid_filename As String
@@ -268,10 +268,10 @@ Module digiflawfinder
         Dim significant_bits As Integer
         Dim compression_code As Integer
         Dim channels As Integer
-        Dim hat As Long
+        Dim flush_i As Long
         Dim histo_tot(,) As Long
 
-        Dim zzz As Long
+        Dim k As Long
         Dim fe_i As Long
 
         Dim w As Integer
@@ -295,11 +295,11 @@ Module digiflawfinder
 
             ReDim histo_tot(3, 3)
 
-            For zzz = 0 To 3
+            For k = 0 To 3
                 For w = 0 To 3
-                    histo_tot(zzz, w) = 0
+                    histo_tot(k, w) = 0
                 Next w
-            Next zzz
+            Next k
 
 
             If Form1.ListBox1.Items.Count = 0 Then
@@ -762,7 +762,7 @@ Module digiflawfinder
             '
             ' flush the samples still held in the circular buffer
             '
-            For hat = 1 To 1000
+            For flush_i = 1 To 1000
                 ' The last 1000 samples read are still ahead of the processing point. Stepping
                 ' fbcur and fb_i 1000 more times without reading moves each of them through the
                 ' detectors; fbcur wraps here the same way adjust_rolling_index does.
@@ -777,7 +777,7 @@ Module digiflawfinder
                 Else
                     fbcur = fbcur + 1
                 End If
-            Next hat
+            Next flush_i
 
             ' Cuts the name out of Form1.Text by skipping "DigiFlawFinder: " (16 characters) and
             ' dropping the last 14 characters of the title. Directory separators and spaces are
@@ -800,11 +800,11 @@ Module digiflawfinder
 
             svrfile_html.WriteLine(g_html_center_on & "Potential Flaws " & run_time & g_html_center_off)
 
-            For zzz = 0 To 4
+            For k = 0 To 4
                 For w = 0 To g_html_table_width_max
-                    g_html_table_fmt(zzz, w) = ""
+                    g_html_table_fmt(k, w) = ""
                 Next w
-            Next zzz
+            Next k
 
             ' Number of columns written for each table: 4 for the track header, 18 for the flaw
             ' rows, 4 for the section title and 7 for the totals.
@@ -1059,18 +1059,18 @@ Module digiflawfinder
                     Call flag_row_cells(g_html_table, col_flag)
                     For j = 0 To table_last_2 - 1
                         If j < 10 Then
-                            ggg = j + 1
+                            col = j + 1
                         Else
-                            ggg = j + 2
+                            col = j + 2
                         End If
 
                         Select Case col_flag(j)
 
                             Case 1
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                             Case 2
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                         End Select
 
@@ -1235,18 +1235,18 @@ Module digiflawfinder
                     Call flag_row_cells(g_html_table, col_flag)
                     For j = 0 To table_last_2 - 1
                         If j < 10 Then
-                            ggg = j + 1
+                            col = j + 1
                         Else
-                            ggg = j + 2
+                            col = j + 2
                         End If
 
                         Select Case col_flag(j)
 
                             Case 1
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                             Case 2
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                         End Select
 
@@ -1411,18 +1411,18 @@ Module digiflawfinder
                     Call flag_row_cells(g_html_table, col_flag)
                     For j = 0 To table_last_2 - 1
                         If j < 10 Then
-                            ggg = j + 1
+                            col = j + 1
                         Else
-                            ggg = j + 2
+                            col = j + 2
                         End If
 
                         Select Case col_flag(j)
 
                             Case 1
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                             Case 2
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                         End Select
 
@@ -1581,18 +1581,18 @@ Module digiflawfinder
                     Call flag_row_cells(g_html_table, col_flag)
                     For j = 0 To table_last_2 - 1
                         If j < 10 Then
-                            ggg = j + 1
+                            col = j + 1
                         Else
-                            ggg = j + 2
+                            col = j + 2
                         End If
 
                         Select Case col_flag(j)
 
                             Case 1
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#CCFFFF width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                             Case 2
-                                g_html_table_fmt(2, ggg) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, ggg) & g_html_add_width_end
+                                g_html_table_fmt(2, col) = "<td align=right bgcolor=#93FFC9 width=" & g_html_table_width(2, col) & g_html_add_width_end
 
                         End Select
 
@@ -1639,8 +1639,8 @@ Module digiflawfinder
                     g_html_table_fmt(4, j) = "<td align=right width=" & g_html_table_width(4, j) & g_html_add_width_end
                 Next j
                 html_write_table_row_fmt(svrfile_html, -1, 4)
-                For zzz = 0 To 3
-                    Select Case zzz
+                For k = 0 To 3
+                    Select Case k
 
                         Case 0
                             g_html_table(4, 1) = "DROP"
@@ -1656,15 +1656,15 @@ Module digiflawfinder
                         Select Case w
                             Case 0, 2
                                 ' lengths are shown in seconds with 5 decimal places
-                                g_html_table(4, w + 2) = Format((histo_tot(zzz, w) / last_sample_rate), "#.00000")
+                                g_html_table(4, w + 2) = Format((histo_tot(k, w) / last_sample_rate), "#.00000")
                             Case Else
-                                g_html_table(4, w + 2) = Format(histo_tot(zzz, w), "#")
+                                g_html_table(4, w + 2) = Format(histo_tot(k, w), "#")
                         End Select
 
                     Next w
                     ' Total Len is left plus right: 441 + 882 samples at 44100 give ".03000".
-                    g_html_table(4, 6) = Format(((histo_tot(zzz, 0) + histo_tot(zzz, 2)) / last_sample_rate), "#.00000")
-                    g_html_table(4, 7) = Format((histo_tot(zzz, 1) + histo_tot(zzz, 3)), "#")
+                    g_html_table(4, 6) = Format(((histo_tot(k, 0) + histo_tot(k, 2)) / last_sample_rate), "#.00000")
+                    g_html_table(4, 7) = Format((histo_tot(k, 1) + histo_tot(k, 3)), "#")
                     html_write_table_row_fmt(svrfile_html, 0, 4)
 
                 Next
