@@ -243,13 +243,13 @@ Module digiflawfinder
         Dim wave_header_chunk_length As Long
         Dim c As Byte
         Dim sample_rate As Long
-        Dim source_filename As String
+        Dim riff_id As String
         Dim global_first_sec As String
         Dim global_first_sec_rem As String
         Dim first_sec As String
         Dim first_sec_rem As String
-        Dim time_point_left As Long
-        Dim time_point_right As Long
+        Dim track_left As Long
+        Dim track_right As Long
         Dim col_flag() As Integer
         Dim col As Long
         Dim temp_val As String
@@ -263,7 +263,7 @@ Module digiflawfinder
         Dim fb_byte() As Byte
 
         Dim first_after_full_reached As Long
-        Dim two_secs As Long
+        Dim last_sec As Long
 
         Dim significant_bits As Integer
         Dim compression_code As Integer
@@ -370,14 +370,14 @@ Module digiflawfinder
             ' bytes, which is the most seconds any accepted rate can fit in flen_tot bytes.
             ' Example: 52920044 bytes in all give indexes 0 to 413, while the same audio at 44100
             ' Hz only reaches second 299.
-            two_secs = CLng(flen_tot / 128000.0)
-            ReDim sec_drop_tbl_first_left(two_secs)
-            ReDim sec_drop_tbl_first_right(two_secs)
-            ReDim sec_drop_tbl_cnt_left(two_secs)
-            ReDim sec_drop_tbl_cnt_right(two_secs)
-            ReDim sec_drop_tbl_occ_left(two_secs)
-            ReDim sec_drop_tbl_occ_right(two_secs)
-            For i = 0 To two_secs
+            last_sec = CLng(flen_tot / 128000.0)
+            ReDim sec_drop_tbl_first_left(last_sec)
+            ReDim sec_drop_tbl_first_right(last_sec)
+            ReDim sec_drop_tbl_cnt_left(last_sec)
+            ReDim sec_drop_tbl_cnt_right(last_sec)
+            ReDim sec_drop_tbl_occ_left(last_sec)
+            ReDim sec_drop_tbl_occ_right(last_sec)
+            For i = 0 To last_sec
                 sec_drop_tbl_first_left(i) = 0
                 sec_drop_tbl_first_right(i) = 0
                 sec_drop_tbl_cnt_left(i) = 0
@@ -390,13 +390,13 @@ Module digiflawfinder
             left_drop_cnt = 0
             right_drop_cnt = 0
 
-            ReDim sec_clip_tbl_first_left(two_secs)
-            ReDim sec_clip_tbl_first_right(two_secs)
-            ReDim sec_clip_tbl_cnt_left(two_secs)
-            ReDim sec_clip_tbl_cnt_right(two_secs)
-            ReDim sec_clip_tbl_occ_left(two_secs)
-            ReDim sec_clip_tbl_occ_right(two_secs)
-            For i = 0 To two_secs
+            ReDim sec_clip_tbl_first_left(last_sec)
+            ReDim sec_clip_tbl_first_right(last_sec)
+            ReDim sec_clip_tbl_cnt_left(last_sec)
+            ReDim sec_clip_tbl_cnt_right(last_sec)
+            ReDim sec_clip_tbl_occ_left(last_sec)
+            ReDim sec_clip_tbl_occ_right(last_sec)
+            For i = 0 To last_sec
                 sec_clip_tbl_first_left(i) = 0
                 sec_clip_tbl_first_right(i) = 0
                 sec_clip_tbl_cnt_left(i) = 0
@@ -409,17 +409,17 @@ Module digiflawfinder
             left_clip_cnt = 0
             right_clip_cnt = 0
 
-            ReDim sec_horz_tbl_first_left(two_secs)
-            ReDim sec_horz_tbl_first_right(two_secs)
-            ReDim sec_horz_tbl_cnt_left(two_secs)
-            ReDim sec_horz_tbl_cnt_right(two_secs)
-            ReDim sec_horz_tbl_occ_left(two_secs)
-            ReDim sec_horz_tbl_occ_right(two_secs)
-            ReDim sec_horz_tbl_type_left(two_secs)
-            ReDim sec_horz_tbl_type_right(two_secs)
-            ReDim sec_horz_tbl_max_left(two_secs)
-            ReDim sec_horz_tbl_max_right(two_secs)
-            For i = 0 To two_secs
+            ReDim sec_horz_tbl_first_left(last_sec)
+            ReDim sec_horz_tbl_first_right(last_sec)
+            ReDim sec_horz_tbl_cnt_left(last_sec)
+            ReDim sec_horz_tbl_cnt_right(last_sec)
+            ReDim sec_horz_tbl_occ_left(last_sec)
+            ReDim sec_horz_tbl_occ_right(last_sec)
+            ReDim sec_horz_tbl_type_left(last_sec)
+            ReDim sec_horz_tbl_type_right(last_sec)
+            ReDim sec_horz_tbl_max_left(last_sec)
+            ReDim sec_horz_tbl_max_right(last_sec)
+            For i = 0 To last_sec
                 sec_horz_tbl_first_left(i) = 0
                 sec_horz_tbl_first_right(i) = 0
                 sec_horz_tbl_cnt_left(i) = 0
@@ -439,15 +439,15 @@ Module digiflawfinder
             right_last_horz_matched_sample = 0
 
 
-            ReDim sec_vert_tbl_first_left(two_secs)
-            ReDim sec_vert_tbl_first_right(two_secs)
-            ReDim sec_vert_tbl_cnt_left(two_secs)
-            ReDim sec_vert_tbl_cnt_right(two_secs)
-            ReDim sec_vert_tbl_occ_left(two_secs)
-            ReDim sec_vert_tbl_occ_right(two_secs)
-            ReDim sec_vert_tbl_max_left(two_secs)
-            ReDim sec_vert_tbl_max_right(two_secs)
-            For i = 0 To two_secs
+            ReDim sec_vert_tbl_first_left(last_sec)
+            ReDim sec_vert_tbl_first_right(last_sec)
+            ReDim sec_vert_tbl_cnt_left(last_sec)
+            ReDim sec_vert_tbl_cnt_right(last_sec)
+            ReDim sec_vert_tbl_occ_left(last_sec)
+            ReDim sec_vert_tbl_occ_right(last_sec)
+            ReDim sec_vert_tbl_max_left(last_sec)
+            ReDim sec_vert_tbl_max_right(last_sec)
+            For i = 0 To last_sec
                 sec_vert_tbl_first_left(i) = 0
                 sec_vert_tbl_first_right(i) = 0
                 sec_vert_tbl_cnt_left(i) = 0
@@ -489,14 +489,14 @@ Module digiflawfinder
                 '
                 ' read wav header
                 '
-                source_filename = ""
+                riff_id = ""
                 wave_header_chunk_length = 0
 
-                ' read_wav_header puts the first chunk ID in source_filename, and that ID must be
+                ' read_wav_header puts the first chunk ID in riff_id, and that ID must be
                 ' RIFF.
-                Call read_wav_header(brr, source_filename, wave_header_chunk_length)
+                Call read_wav_header(brr, riff_id, wave_header_chunk_length)
 
-                If source_filename <> "RIFF" Then
+                If riff_id <> "RIFF" Then
                     display_msgbox("bad RIFF: " & fn(fn_cnt))
                     Exit Sub
                 End If
@@ -923,8 +923,8 @@ Module digiflawfinder
             ' -1 matches no track, so the first row of each section always writes its track
             ' header.
             d = -1
-            time_point_left = 0
-            time_point_right = 0
+            track_left = 0
+            track_right = 0
             ' One row for each second that holds a flaw on either channel, in time order.
             For i = 0 To t_end
                 If sec_drop_tbl_cnt_left(i) > 0 Or sec_drop_tbl_cnt_right(i) > 0 Then
@@ -943,7 +943,7 @@ Module digiflawfinder
                         g_html_table_fmt(2, j) = "<td align=right width=" & g_html_table_width(2, j) & g_html_add_width_end
                     Next
 
-                    ' fmt_time_filename_parse also sets time_point_left to the track index of the
+                    ' fmt_time_filename_parse also sets track_left to the track index of the
                     ' run's first position.
                     If sec_drop_tbl_cnt_left(i) > 0 Then
                         fmt_time_filename_parse(sec_drop_tbl_first_left(i),
@@ -951,7 +951,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_left,
+                                                track_left,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -985,7 +985,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_right,
+                                                track_right,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1012,17 +1012,17 @@ Module digiflawfinder
                     ' header goes to the earlier track and the channel in the later track is
                     ' marked "n".
                     If sec_drop_tbl_cnt_left(i) = 0 Then
-                        d_last = time_point_right
+                        d_last = track_right
                     Else
                         If sec_drop_tbl_cnt_right(i) = 0 Then
-                            d_last = time_point_left
+                            d_last = track_left
                         Else
-                            If time_point_left > time_point_right Then
-                                d_last = time_point_right
+                            If track_left > track_right Then
+                                d_last = track_right
                                 g_html_table(2, 6) = "n"
                             Else
-                                d_last = time_point_left
-                                If time_point_left < time_point_right Then
+                                d_last = track_left
+                                If track_left < track_right Then
                                     g_html_table(2, 15) = "n"
                                 End If
                             End If
@@ -1107,8 +1107,8 @@ Module digiflawfinder
 
             html_write_table_row_fmt(svrfile_html, -1, 2)
             d = -1
-            time_point_left = 0
-            time_point_right = 0
+            track_left = 0
+            track_right = 0
             For i = 0 To t_end
                 If sec_clip_tbl_cnt_left(i) > 0 Or sec_clip_tbl_cnt_right(i) > 0 Then
 
@@ -1130,7 +1130,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_left,
+                                                track_left,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1167,7 +1167,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_right,
+                                                track_right,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1194,19 +1194,19 @@ Module digiflawfinder
                         g_html_table(2, 18) = ""
                     End If
                     If sec_clip_tbl_cnt_left(i) = 0 Then
-                        d_last = time_point_right
+                        d_last = track_right
                     Else
                         If sec_clip_tbl_cnt_right(i) = 0 Then
-                            d_last = time_point_left
+                            d_last = track_left
 
                         Else
-                            If time_point_left > time_point_right Then
-                                d_last = time_point_right
+                            If track_left > track_right Then
+                                d_last = track_right
                                 g_html_table(2, 6) = "n"
 
                             Else
-                                d_last = time_point_left
-                                If time_point_left < time_point_right Then
+                                d_last = track_left
+                                If track_left < track_right Then
                                     g_html_table(2, 15) = "n"
                                 End If
                             End If
@@ -1281,8 +1281,8 @@ Module digiflawfinder
 
             html_write_table_row_fmt(svrfile_html, -1, 2)
             d = -1
-            time_point_left = 0
-            time_point_right = 0
+            track_left = 0
+            track_right = 0
             For i = 0 To t_end
                 If sec_horz_tbl_cnt_left(i) > 0 Or sec_horz_tbl_cnt_right(i) > 0 Then
 
@@ -1307,7 +1307,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_left,
+                                                track_left,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1344,7 +1344,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_right,
+                                                track_right,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1372,17 +1372,17 @@ Module digiflawfinder
                     End If
 
                     If sec_horz_tbl_cnt_left(i) = 0 Then
-                        d_last = time_point_right
+                        d_last = track_right
                     Else
                         If sec_horz_tbl_cnt_right(i) = 0 Then
-                            d_last = time_point_left
+                            d_last = track_left
                         Else
-                            If time_point_left > time_point_right Then
-                                d_last = time_point_right
+                            If track_left > track_right Then
+                                d_last = track_right
                                 g_html_table(2, 6) = "n"
                             Else
-                                d_last = time_point_left
-                                If time_point_left < time_point_right Then
+                                d_last = track_left
+                                If track_left < track_right Then
                                     g_html_table(2, 15) = "n"
                                 End If
                             End If
@@ -1457,8 +1457,8 @@ Module digiflawfinder
 
             html_write_table_row_fmt(svrfile_html, -1, 2)
             d = -1
-            time_point_left = 0
-            time_point_right = 0
+            track_left = 0
+            track_right = 0
             For i = 0 To t_end
                 If sec_vert_tbl_cnt_left(i) > 0 Or sec_vert_tbl_cnt_right(i) > 0 Then
 
@@ -1480,7 +1480,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_left,
+                                                track_left,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1517,7 +1517,7 @@ Module digiflawfinder
                                                 data_start,
                                                 fn_max,
                                                 data_chunk_length,
-                                                time_point_right,
+                                                track_right,
                                                 global_first_sec,
                                                 global_first_sec_rem,
                                                 first_sec,
@@ -1544,17 +1544,17 @@ Module digiflawfinder
                         g_html_table(2, 18) = ""
                     End If
                     If sec_vert_tbl_cnt_left(i) = 0 Then
-                        d_last = time_point_right
+                        d_last = track_right
                     Else
                         If sec_vert_tbl_cnt_right(i) = 0 Then
-                            d_last = time_point_left
+                            d_last = track_left
                         Else
-                            If time_point_left > time_point_right Then
-                                d_last = time_point_right
+                            If track_left > track_right Then
+                                d_last = track_right
                                 g_html_table(2, 6) = "n"
                             Else
-                                d_last = time_point_left
-                                If time_point_left < time_point_right Then
+                                d_last = track_left
+                                If track_left < track_right Then
                                     g_html_table(2, 15) = "n"
                                 End If
                             End If
