@@ -688,7 +688,7 @@ Module digiflawfinder
                                 ' files, so later tracks join the same continuous stream and a run
                                 ' that spans two files is counted as one run.
                                 If first_after_full_reached = 0 Then
-                                    If fbcur = 999.0 Then
+                                    If fbcur = 999 Then
                                         first_after_full_reached = 1
                                     End If
                                 Else
@@ -1700,7 +1700,7 @@ Module digiflawfinder
             End If
 
         Catch ex As Exception
-            display_msgbox("error in find flaw process: " & ex.Message.ToString)
+            display_msgbox("error in find flaw process: " & ex.Message)
 
         End Try
 
@@ -1912,8 +1912,8 @@ Module digiflawfinder
         ' about 1000 samples of history and 999 of look-ahead in the buffer. fb_i - 4000 is the
         ' byte offset of that same sample in the combined stream, because fb_i has moved on 4
         ' bytes for each of the 1000 samples read since.
-        left_loc = adjust_rolling_index(CLng(fbcur - 1 * 1000.0))
-        left_sample_time = CLng(fb_i - (1 * 4000.0))
+        left_loc = adjust_rolling_index(fbcur - 1000)
+        left_sample_time = fb_i - 4000
 
         left_sample = fbleft(left_loc)
         right_sample = fbright(left_loc)
@@ -1987,8 +1987,8 @@ Module digiflawfinder
         Dim left_sample As Long
         Dim right_sample As Long
 
-        last_filetime_loc = adjust_rolling_index(CLng(fbcur - 1 * 1000.0))
-        last_fileloc_time_byte = CLng(fb_i - (1 * 4000.0))
+        last_filetime_loc = adjust_rolling_index(fbcur - 1000)
+        last_fileloc_time_byte = fb_i - 4000
 
         If last_fileloc_time_byte < 4 Then
             Exit Sub
@@ -2130,8 +2130,8 @@ Module digiflawfinder
         horzs_last_window(8) = 10
         horzs_last_window(9) = 7
 
-        last_filetime_loc = adjust_rolling_index(CLng(fbcur - 1 * 1000.0))
-        last_fileloc_time_byte = CLng(fb_i - (1 * 4000.0))
+        last_filetime_loc = adjust_rolling_index(fbcur - 1000)
+        last_fileloc_time_byte = fb_i - 4000
         rel_sample_secs = CLng(last_fileloc_time_byte / 4.0)
 
         ' j is still 0 here, so both guards use group 0's window of 20. They skip the first 19
@@ -2174,7 +2174,7 @@ Module digiflawfinder
 
             ' The cap of 1000 keeps the look-back inside the history the buffer still holds behind
             ' the processing point.
-            If y_test > 1000.0 Then  'limits how much farther the horz can be from the detected horz
+            If y_test > 1000 Then  'limits how much farther the horz can be from the detected horz
                 y_test = 1000
             End If
 
@@ -2374,7 +2374,7 @@ Module digiflawfinder
             y_test = horzs_last_window(j) * j2 * j2
 
 
-            If y_test > 1000.0 Then  'limits how much farther the horz can be from the detected horz
+            If y_test > 1000 Then  'limits how much farther the horz can be from the detected horz
                 y_test = 1000
             End If
 
@@ -2559,8 +2559,8 @@ Module digiflawfinder
         Dim right_brick As Long
         Const mult As Double = 2.4
 
-        left_loc = adjust_rolling_index(CLng(fbcur - 1 * 1000.0))
-        last_fileloc_time_byte = CLng(fb_i - (1 * 4000.0))
+        left_loc = adjust_rolling_index(fbcur - 1000)
+        last_fileloc_time_byte = fb_i - 4000
 
 
         'this check is needed on certain occasions when processing multifile wav audio
