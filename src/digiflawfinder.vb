@@ -2078,14 +2078,14 @@ Module digiflawfinder
         Dim i0 As Long
         Dim int_test As Long
         Dim j2 As Long
-        Dim y_test As Long
+        Dim window_len As Long
         Dim y_i As Long
-        Dim temp_sec As Long
+        Dim tolerance As Long
         Dim temp_sample As Long
 
         Dim s As Long
 
-        Dim rel_sample_secs As Long
+        Dim sample_index As Long
 
 
         '
@@ -2132,7 +2132,7 @@ Module digiflawfinder
 
         last_filetime_loc = adjust_rolling_index(fbcur - 1000)
         last_fileloc_time_byte = fb_i - 4000
-        rel_sample_secs = CLng(last_fileloc_time_byte / 4.0)
+        sample_index = CLng(last_fileloc_time_byte / 4.0)
 
         ' j is still 0 here, so both guards use group 0's window of 20. They skip the first 19
         ' samples of the stream and, during the flush, the last 21.
@@ -2169,41 +2169,41 @@ Module digiflawfinder
 
             i0 = 1
             y_i = 1
-            y_test = horzs_last_window(j) * j2 * j2
+            window_len = horzs_last_window(j) * j2 * j2
 
 
             ' The cap of 1000 keeps the look-back inside the history the buffer still holds behind
             ' the processing point.
-            If y_test > 1000 Then  'limits how much farther the horz can be from the detected horz
-                y_test = 1000
+            If window_len > 1000 Then  'limits how much farther the horz can be from the detected horz
+                window_len = 1000
             End If
 
             If j2 = 0 Then
                 If Math.Abs(left_sample) < 200 Then
-                    temp_sec = 0
-                    y_test = 16
+                    tolerance = 0
+                    window_len = 16
                 Else
-                    temp_sec = 0
-                    y_test = 8
+                    tolerance = 0
+                    window_len = 8
                 End If
             Else
-                temp_sec = horz_value(j) * j2
+                tolerance = horz_value(j) * j2
 
             End If
 
-            Do Until y_i = 0 Or i0 > y_test
-                ' A new run may not begin within y_test samples of the last matched sample. This
+            Do Until y_i = 0 Or i0 > window_len
+                ' A new run may not begin within window_len samples of the last matched sample. This
                 ' is tested on the first comparison of pass 0, and setting j2 to 5 makes the outer
                 ' loop end after its increment with no match. Example: with the last match at
                 ' sample 1000 and a loud sample, no new run can begin before sample 1008.
-                If left_horz_cnt = 0 And left_last_horz_matched_sample + y_test > rel_sample_secs Then
+                If left_horz_cnt = 0 And left_last_horz_matched_sample + window_len > sample_index Then
                     y_i = 0
                     j2 = 5
                 Else
 
                     temp_sample = fbleft(adjust_rolling_index(last_filetime_loc - i0))
 
-                    If Math.Abs(left_sample - temp_sample) > temp_sec Then
+                    If Math.Abs(left_sample - temp_sample) > tolerance Then
                         y_i = 0
                     Else
                         i0 = i0 + 1
@@ -2226,20 +2226,20 @@ Module digiflawfinder
         End If
 
         If y_i = -1 Then
-            left_last_horz_matched_sample = rel_sample_secs
+            left_last_horz_matched_sample = sample_index
 
             left_horz_cnt = left_horz_cnt + 1
             If left_horz_cnt = 1 Then
-                ' y_test still holds the window of the pass that matched, so the run is dated from
+                ' window_len still holds the window of the pass that matched, so the run is dated from
                 ' the start of that window. Example: a match with a window of 80 at sample 50000
                 ' starts at 49921.
-                horz_left_j = CLng(last_fileloc_time_byte / 4.0 - y_test + 1.0) \ last_sample_rate
+                horz_left_j = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0) \ last_sample_rate
 
                 '
                 ' if sec_horz_tbl_occ... = 0 then this is 1st event for this tbl entry so set up first vals
                 '
                 If sec_horz_tbl_occ_left(horz_left_j) = 0 Then
-                    sec_horz_tbl_first_left(horz_left_j) = CLng(last_fileloc_time_byte / 4.0 - y_test + 1.0)
+                    sec_horz_tbl_first_left(horz_left_j) = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0)
                 End If
 
                 ' The max is taken only from the sample that opens a run, and it keeps its sign.
@@ -2250,7 +2250,7 @@ Module digiflawfinder
                 sec_horz_tbl_occ_left(horz_left_j) = sec_horz_tbl_occ_left(horz_left_j) + 1
                 ' The whole matched window is counted at once; each further matched sample adds
                 ' one in the Else below.
-                sec_horz_tbl_cnt_left(horz_left_j) = sec_horz_tbl_cnt_left(horz_left_j) + y_test
+                sec_horz_tbl_cnt_left(horz_left_j) = sec_horz_tbl_cnt_left(horz_left_j) + window_len
                 '
                 ' update sec_horz_tbl_type_left to set type of horz based on the samples around it
                 '
@@ -2273,7 +2273,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - y_test - k1)
+                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
                             If left_sample - fbleft(more_window) > left_sample * 0.1 Then
                                 int_test = -1
                             ElseIf left_sample - fbleft(more_window) < left_sample * -0.1 Then
@@ -2303,7 +2303,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - y_test - k1)
+                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
                             If left_sample - fbleft(more_window) < left_sample * 0.1 Then
                                 int_test = -1
                             ElseIf left_sample - fbleft(more_window) > left_sample * -0.1 Then
@@ -2371,29 +2371,29 @@ Module digiflawfinder
 
             i0 = 1
             y_i = 1
-            y_test = horzs_last_window(j) * j2 * j2
+            window_len = horzs_last_window(j) * j2 * j2
 
 
-            If y_test > 1000 Then  'limits how much farther the horz can be from the detected horz
-                y_test = 1000
+            If window_len > 1000 Then  'limits how much farther the horz can be from the detected horz
+                window_len = 1000
             End If
 
             If j2 = 0 Then
                 If Math.Abs(right_sample) < 200 Then
-                    temp_sec = 0
-                    y_test = 16
+                    tolerance = 0
+                    window_len = 16
                 Else
-                    temp_sec = 0
-                    y_test = 8
+                    tolerance = 0
+                    window_len = 8
                 End If
             Else
-                temp_sec = horz_value(j) * j2
+                tolerance = horz_value(j) * j2
 
             End If
 
-            Do Until y_i = 0 Or i0 > y_test
+            Do Until y_i = 0 Or i0 > window_len
 
-                If right_horz_cnt = 0 And right_last_horz_matched_sample + y_test > rel_sample_secs Then
+                If right_horz_cnt = 0 And right_last_horz_matched_sample + window_len > sample_index Then
                     y_i = 0
                     j2 = 5
 
@@ -2402,7 +2402,7 @@ Module digiflawfinder
                     temp_sample = fbright(adjust_rolling_index(last_filetime_loc - i0))
 
 
-                    If Math.Abs(right_sample - temp_sample) > temp_sec Then
+                    If Math.Abs(right_sample - temp_sample) > tolerance Then
                         y_i = 0
                     Else
                         i0 = i0 + 1
@@ -2421,17 +2421,17 @@ Module digiflawfinder
         End If
 
         If y_i = -1 Then
-            right_last_horz_matched_sample = rel_sample_secs
+            right_last_horz_matched_sample = sample_index
 
             right_horz_cnt = right_horz_cnt + 1
             If right_horz_cnt = 1 Then
-                horz_right_j = CLng(last_fileloc_time_byte / 4.0 - y_test + 1.0) \ last_sample_rate
+                horz_right_j = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0) \ last_sample_rate
 
                 '
                 ' if sec_horz_tbl_occ... = 0 then this is 1st event for this tbl entry so set up first vals
                 '
                 If sec_horz_tbl_occ_right(horz_right_j) = 0 Then
-                    sec_horz_tbl_first_right(horz_right_j) = CLng(last_fileloc_time_byte / 4.0 - y_test + 1.0)
+                    sec_horz_tbl_first_right(horz_right_j) = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0)
                 End If
 
                 If Math.Abs(right_sample) > Math.Abs(sec_horz_tbl_max_right(horz_right_j)) Then
@@ -2439,7 +2439,7 @@ Module digiflawfinder
                 End If
 
                 sec_horz_tbl_occ_right(horz_right_j) = sec_horz_tbl_occ_right(horz_right_j) + 1
-                sec_horz_tbl_cnt_right(horz_right_j) = sec_horz_tbl_cnt_right(horz_right_j) + y_test
+                sec_horz_tbl_cnt_right(horz_right_j) = sec_horz_tbl_cnt_right(horz_right_j) + window_len
 
                 If right_sample >= -100 And right_sample <= 100 Then
                     If sec_horz_tbl_type_right(horz_right_j) > "" And sec_horz_tbl_type_right(horz_right_j) <> "d" Then
@@ -2455,7 +2455,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - y_test - k1)
+                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
                             If right_sample - fbright(more_window) > right_sample * 0.1 Then
                                 int_test = -1
                             ElseIf right_sample - fbright(more_window) < right_sample * -0.1 Then
@@ -2482,7 +2482,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - y_test - k1)
+                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
                             If right_sample - fbright(more_window) < right_sample * 0.1 Then
                                 int_test = -1
                             ElseIf right_sample - fbright(more_window) > right_sample * -0.1 Then
