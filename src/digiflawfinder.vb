@@ -2230,8 +2230,8 @@ Module digiflawfinder
 
             left_horz_cnt = left_horz_cnt + 1
             If left_horz_cnt = 1 Then
-                ' window_len still holds the window of the pass that matched, so the run is dated from
-                ' the start of that window. Example: a match with a window of 80 at sample 50000
+                ' window_len still holds the window of the pass that matched, so the run is dated
+                ' from the start of that window. Example: a match with a window of 80 at sample 50000
                 ' starts at 49921.
                 horz_left_j = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0) \ last_sample_rate
 
@@ -2552,11 +2552,11 @@ Module digiflawfinder
 
         Dim left_j As Long
 
-        Dim vert_horz_vert As Long
+        Dim is_vert As Long
 
         Dim right_j As Long
-        Dim brick As Long
-        Dim right_brick As Long
+        Dim left_min_slope As Long
+        Dim right_min_slope As Long
         Const mult As Double = 2.4
 
         left_loc = adjust_rolling_index(fbcur - 1000)
@@ -2574,24 +2574,24 @@ Module digiflawfinder
             Exit Sub
         End If
 
-        ' brick is the minimum slope and acceleration for a spike, scaled to the local level and
-        ' never below 1000. Division binds before addition, so only the earlier sample is halved:
-        ' levels of 10000 and 8000 give (10000 + 4000) * 0.3 = 4200.
-        brick = CLng((Math.Abs(fbleft(left_loc)) + Math.Abs(fbleft(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
+        ' left_min_slope is the minimum slope and acceleration for a spike, scaled to the local
+        ' level and never below 1000. Division binds before addition, so only the earlier sample is
+        ' halved: levels of 10000 and 8000 give (10000 + 4000) * 0.3 = 4200.
+        left_min_slope = CLng((Math.Abs(fbleft(left_loc)) + Math.Abs(fbleft(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
 
-        If brick < 1000 Then
-            brick = 1000
+        If left_min_slope < 1000 Then
+            left_min_slope = 1000
         End If
 
-        right_brick = CLng((Math.Abs(fbright(left_loc)) + Math.Abs(fbright(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
+        right_min_slope = CLng((Math.Abs(fbright(left_loc)) + Math.Abs(fbright(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
 
-        If right_brick < 1000 Then
-            right_brick = 1000
+        If right_min_slope < 1000 Then
+            right_min_slope = 1000
         End If
 
-        ' The test below needs |j| of at least 1000, with a and v at least brick in the same
-        ' direction and all three of one sign. v must also be larger in magnitude than the next
-        ' sample's v, so only the steepest point of a jump qualifies.
+        ' The test below needs |j| of at least 1000, with a and v at least left_min_slope (or
+        ' right_min_slope) in the same direction and all three of one sign. v must also be larger in
+        ' magnitude than the next sample's v, so only the steepest point of a jump qualifies.
         left_j = fbleft_j(left_loc)
         right_j = fbright_j(left_loc)
 
@@ -2602,8 +2602,8 @@ Module digiflawfinder
         ' ------------------------------
         '
 
-        If ((left_j <= -1000 And fbleft_a(left_loc) <= -brick And fbleft_v(left_loc) <= -brick) Or _
-            (left_j >= 1000 And fbleft_a(left_loc) >= brick And fbleft_v(left_loc) >= brick)) And _
+        If ((left_j <= -1000 And fbleft_a(left_loc) <= -left_min_slope And fbleft_v(left_loc) <= -left_min_slope) Or _
+            (left_j >= 1000 And fbleft_a(left_loc) >= left_min_slope And fbleft_v(left_loc) >= left_min_slope)) And _
             ((fbleft_v(left_loc) > 0 And fbleft_a(left_loc) > 0 And fbleft_j(left_loc) > 0) Or _
             (fbleft_v(left_loc) < 0 And fbleft_a(left_loc) < 0 And fbleft_j(left_loc) < 0)) And _
             ((fbleft_v(left_loc) > 0 And fbleft_v(left_loc) > fbleft_v(adjust_rolling_index(left_loc + 1))) Or _
@@ -2617,7 +2617,7 @@ Module digiflawfinder
                 vert_min_range(hat) = 0
                 vert_max_range(hat) = 0
             Next hat
-            vert_horz_vert = -1
+            is_vert = -1
             back_k = 1
 
             ' Spread of v, a and j over the 10 samples before the candidate.
@@ -2669,10 +2669,10 @@ Module digiflawfinder
             If fbleft_v(left_loc) < vert_max_range(1) And fbleft_v(left_loc) > vert_min_range(1) _
             Or fbleft_a(left_loc) < vert_max_range(2) And fbleft_a(left_loc) > vert_min_range(2) _
             Or fbleft_j(left_loc) < vert_max_range(3) And fbleft_j(left_loc) > vert_min_range(3) Then
-                vert_horz_vert = 0
+                is_vert = 0
             End If
 
-            If vert_horz_vert = -1 Then
+            If is_vert = -1 Then
 
                 For hat = 0 To 3
                     vert_max(hat) = -20000000
@@ -2742,12 +2742,12 @@ Module digiflawfinder
                 If fbleft_v(left_loc) < vert_max_range(1) And fbleft_v(left_loc) > vert_min_range(1) _
                 Or fbleft_a(left_loc) < vert_max_range(2) And fbleft_a(left_loc) > vert_min_range(2) _
                 Or fbleft_j(left_loc) < vert_max_range(3) And fbleft_j(left_loc) > vert_min_range(3) Then
-                    vert_horz_vert = 0
+                    is_vert = 0
                 End If
 
             End If
 
-            If vert_horz_vert = -1 Then
+            If is_vert = -1 Then
 
                 ' vert_repeat_sensitivity is 1 and the count is reset right after, so every
                 ' qualifying sample opens a new occurrence of length 1 in its own second's bucket.
@@ -2788,8 +2788,8 @@ Module digiflawfinder
         End If
 
 
-        If ((right_j <= -1000 And fbright_a(left_loc) <= -right_brick And fbright_v(left_loc) <= -right_brick) Or _
-            (right_j >= 1000 And fbright_a(left_loc) >= right_brick And fbright_v(left_loc) >= right_brick)) And _
+        If ((right_j <= -1000 And fbright_a(left_loc) <= -right_min_slope And fbright_v(left_loc) <= -right_min_slope) Or _
+            (right_j >= 1000 And fbright_a(left_loc) >= right_min_slope And fbright_v(left_loc) >= right_min_slope)) And _
             ((fbright_v(left_loc) > 0 And fbright_a(left_loc) > 0 And fbright_j(left_loc) > 0) Or _
             (fbright_v(left_loc) < 0 And fbright_a(left_loc) < 0 And fbright_j(left_loc) < 0)) And _
             ((fbright_v(left_loc) > 0 And fbright_v(left_loc) > fbright_v(adjust_rolling_index(left_loc + 1))) Or _
@@ -2802,7 +2802,7 @@ Module digiflawfinder
                 vert_min_range(hat) = 0
                 vert_max_range(hat) = 0
             Next hat
-            vert_horz_vert = -1
+            is_vert = -1
             back_k = 1
 
             Do
@@ -2847,10 +2847,10 @@ Module digiflawfinder
             If fbright_v(left_loc) < vert_max_range(1) And fbright_v(left_loc) > vert_min_range(1) _
             Or fbright_a(left_loc) < vert_max_range(2) And fbright_a(left_loc) > vert_min_range(2) _
             Or fbright_j(left_loc) < vert_max_range(3) And fbright_j(left_loc) > vert_min_range(3) Then
-                vert_horz_vert = 0
+                is_vert = 0
             End If
 
-            If vert_horz_vert = -1 Then
+            If is_vert = -1 Then
 
                 For hat = 0 To 3
                     vert_max(hat) = -20000000
@@ -2916,12 +2916,12 @@ Module digiflawfinder
                 If fbright_v(left_loc) < vert_max_range(1) And fbright_v(left_loc) > vert_min_range(1) _
                 Or fbright_a(left_loc) < vert_max_range(2) And fbright_a(left_loc) > vert_min_range(2) _
                 Or fbright_j(left_loc) < vert_max_range(3) And fbright_j(left_loc) > vert_min_range(3) Then
-                    vert_horz_vert = 0
+                    is_vert = 0
                 End If
             End If
 
 
-            If vert_horz_vert = -1 Then
+            If is_vert = -1 Then
                 right_vert_cnt = right_vert_cnt + 1
                 If right_vert_cnt >= vert_repeat_sensitivity Then
                     If right_vert_cnt = vert_repeat_sensitivity Then
