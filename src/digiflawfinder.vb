@@ -1905,18 +1905,18 @@ Module digiflawfinder
     Sub process_drops()
         Dim left_sample As Long
         Dim right_sample As Long
-        Dim left_loc As Long
-        Dim left_sample_time As Long
+        Dim sample_loc As Long
+        Dim sample_byte As Long
 
         ' Every detector works on the sample 1000 slots behind the write position, which leaves
         ' about 1000 samples of history and 999 of look-ahead in the buffer. fb_i - 4000 is the
         ' byte offset of that same sample in the combined stream, because fb_i has moved on 4
         ' bytes for each of the 1000 samples read since.
-        left_loc = adjust_rolling_index(fbcur - 1000)
-        left_sample_time = fb_i - 4000
+        sample_loc = adjust_rolling_index(fbcur - 1000)
+        sample_byte = fb_i - 4000
 
-        left_sample = fbleft(left_loc)
-        right_sample = fbright(left_loc)
+        left_sample = fbleft(sample_loc)
+        right_sample = fbright(sample_loc)
 
 
         If left_sample = 0 Then
@@ -1927,12 +1927,12 @@ Module digiflawfinder
                     ' Example: zeros at samples 100 to 107 reach the count of 8 at sample 107, so
                     ' the start is 107 - 8 + 1 = 100 and the bucket is 100 \ 44100 = second 0. The
                     ' whole run is charged to that bucket even if it runs on into the next second.
-                    drop_left_j = CLng(left_sample_time / 4.0 - drop_repeat_sensitivity + 1.0) \ last_sample_rate
+                    drop_left_j = CLng(sample_byte / 4.0 - drop_repeat_sensitivity + 1.0) \ last_sample_rate
 
                     ' Only the first run that starts in a given second sets its first position;
                     ' later runs in that second only add to occ and cnt.
                     If sec_drop_tbl_occ_left(drop_left_j) = 0 Then
-                        sec_drop_tbl_first_left(drop_left_j) = CLng(left_sample_time / 4.0 - drop_repeat_sensitivity + 1.0)
+                        sec_drop_tbl_first_left(drop_left_j) = CLng(sample_byte / 4.0 - drop_repeat_sensitivity + 1.0)
                     End If
 
                     sec_drop_tbl_occ_left(drop_left_j) = sec_drop_tbl_occ_left(drop_left_j) + 1
@@ -1955,10 +1955,10 @@ Module digiflawfinder
             right_drop_cnt = right_drop_cnt + 1
             If right_drop_cnt >= drop_repeat_sensitivity Then
                 If right_drop_cnt = drop_repeat_sensitivity Then
-                    drop_right_j = CLng(left_sample_time / 4.0 - drop_repeat_sensitivity + 1.0) \ last_sample_rate
+                    drop_right_j = CLng(sample_byte / 4.0 - drop_repeat_sensitivity + 1.0) \ last_sample_rate
 
                     If sec_drop_tbl_occ_right(drop_right_j) = 0 Then
-                        sec_drop_tbl_first_right(drop_right_j) = CLng(left_sample_time / 4.0 - drop_repeat_sensitivity + 1.0)
+                        sec_drop_tbl_first_right(drop_right_j) = CLng(sample_byte / 4.0 - drop_repeat_sensitivity + 1.0)
                     End If
 
                     sec_drop_tbl_occ_right(drop_right_j) = sec_drop_tbl_occ_right(drop_right_j) + 1
@@ -1982,34 +1982,34 @@ Module digiflawfinder
     ''' </summary>
     Sub process_clips()
 
-        Dim last_filetime_loc As Long
-        Dim last_fileloc_time_byte As Long
+        Dim sample_loc As Long
+        Dim sample_byte As Long
         Dim left_sample As Long
         Dim right_sample As Long
 
-        last_filetime_loc = adjust_rolling_index(fbcur - 1000)
-        last_fileloc_time_byte = fb_i - 4000
+        sample_loc = adjust_rolling_index(fbcur - 1000)
+        sample_byte = fb_i - 4000
 
-        If last_fileloc_time_byte < 4 Then
+        If sample_byte < 4 Then
             Exit Sub
         End If
 
-        If fb_i_last > 0 And last_fileloc_time_byte > fb_i_last - 12 Then
+        If fb_i_last > 0 And sample_byte > fb_i_last - 12 Then
             Exit Sub
         End If
 
-        left_sample = fbleft(last_filetime_loc)
-        right_sample = fbright(last_filetime_loc)
+        left_sample = fbleft(sample_loc)
+        right_sample = fbright(sample_loc)
 
         ' Int16 values never go past these bounds, so only the two extreme values match.
         If left_sample <= -32768 Or left_sample >= 32767 Then
             left_clip_cnt = left_clip_cnt + 1
             If left_clip_cnt >= clip_repeat_sensitivity Then
                 If left_clip_cnt = clip_repeat_sensitivity Then
-                    clip_left_j = CLng(last_fileloc_time_byte / 4.0 - clip_repeat_sensitivity + 1.0) \ last_sample_rate
+                    clip_left_j = CLng(sample_byte / 4.0 - clip_repeat_sensitivity + 1.0) \ last_sample_rate
 
                     If sec_clip_tbl_occ_left(clip_left_j) = 0 Then
-                        sec_clip_tbl_first_left(clip_left_j) = CLng(last_fileloc_time_byte / 4.0 - clip_repeat_sensitivity + 1.0)
+                        sec_clip_tbl_first_left(clip_left_j) = CLng(sample_byte / 4.0 - clip_repeat_sensitivity + 1.0)
                     End If
 
                     sec_clip_tbl_occ_left(clip_left_j) = sec_clip_tbl_occ_left(clip_left_j) + 1
@@ -2031,10 +2031,10 @@ Module digiflawfinder
             right_clip_cnt = right_clip_cnt + 1
             If right_clip_cnt >= clip_repeat_sensitivity Then
                 If right_clip_cnt = clip_repeat_sensitivity Then
-                    clip_right_j = CLng(last_fileloc_time_byte / 4.0 - clip_repeat_sensitivity + 1.0) \ last_sample_rate
+                    clip_right_j = CLng(sample_byte / 4.0 - clip_repeat_sensitivity + 1.0) \ last_sample_rate
 
                     If sec_clip_tbl_occ_right(clip_right_j) = 0 Then
-                        sec_clip_tbl_first_right(clip_right_j) = CLng(last_fileloc_time_byte / 4.0 - clip_repeat_sensitivity + 1.0)
+                        sec_clip_tbl_first_right(clip_right_j) = CLng(sample_byte / 4.0 - clip_repeat_sensitivity + 1.0)
                     End If
 
                     sec_clip_tbl_occ_right(clip_right_j) = sec_clip_tbl_occ_right(clip_right_j) + 1
@@ -2065,8 +2065,8 @@ Module digiflawfinder
 
         Dim left_sample As Long
         Dim right_sample As Long
-        Dim last_filetime_loc As Long
-        Dim last_fileloc_time_byte As Long
+        Dim sample_loc As Long
+        Dim sample_byte As Long
 
 
         Dim horz_value(10) As Long
@@ -2130,23 +2130,23 @@ Module digiflawfinder
         horzs_last_window(8) = 10
         horzs_last_window(9) = 7
 
-        last_filetime_loc = adjust_rolling_index(fbcur - 1000)
-        last_fileloc_time_byte = fb_i - 4000
-        sample_index = CLng(last_fileloc_time_byte / 4.0)
+        sample_loc = adjust_rolling_index(fbcur - 1000)
+        sample_byte = fb_i - 4000
+        sample_index = CLng(sample_byte / 4.0)
 
         ' j is still 0 here, so both guards use group 0's window of 20. They skip the first 19
         ' samples of the stream and, during the flush, the last 21.
-        If last_fileloc_time_byte < 4 * (horzs_last_window(j) - 1) Then
+        If sample_byte < 4 * (horzs_last_window(j) - 1) Then
             Exit Sub
         End If
 
-        If fb_i_last > 0 And last_fileloc_time_byte > fb_i_last - (4 * (horzs_last_window(j) + 1)) Then
+        If fb_i_last > 0 And sample_byte > fb_i_last - (4 * (horzs_last_window(j) + 1)) Then
             Exit Sub
         End If
 
-        left_sample = fbleft(last_filetime_loc)
+        left_sample = fbleft(sample_loc)
 
-        right_sample = fbright(last_filetime_loc)
+        right_sample = fbright(sample_loc)
 
         '
         ' search horz_entered_value until appropriate value found
@@ -2201,7 +2201,7 @@ Module digiflawfinder
                     j2 = 5
                 Else
 
-                    temp_sample = fbleft(adjust_rolling_index(last_filetime_loc - i0))
+                    temp_sample = fbleft(adjust_rolling_index(sample_loc - i0))
 
                     If Math.Abs(left_sample - temp_sample) > tolerance Then
                         y_i = 0
@@ -2233,13 +2233,13 @@ Module digiflawfinder
                 ' window_len still holds the window of the pass that matched, so the run is dated
                 ' from the start of that window. Example: a match with a window of 80 at sample 50000
                 ' starts at 49921.
-                horz_left_j = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0) \ last_sample_rate
+                horz_left_j = CLng(sample_byte / 4.0 - window_len + 1.0) \ last_sample_rate
 
                 '
                 ' if sec_horz_tbl_occ... = 0 then this is 1st event for this tbl entry so set up first vals
                 '
                 If sec_horz_tbl_occ_left(horz_left_j) = 0 Then
-                    sec_horz_tbl_first_left(horz_left_j) = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0)
+                    sec_horz_tbl_first_left(horz_left_j) = CLng(sample_byte / 4.0 - window_len + 1.0)
                 End If
 
                 ' The max is taken only from the sample that opens a run, and it keeps its sign.
@@ -2273,7 +2273,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
+                            more_window = adjust_rolling_index(sample_loc - window_len - k1)
                             If left_sample - fbleft(more_window) > left_sample * 0.1 Then
                                 int_test = -1
                             ElseIf left_sample - fbleft(more_window) < left_sample * -0.1 Then
@@ -2286,7 +2286,7 @@ Module digiflawfinder
                             k1 = 1
                             s = 0
                             Do Until k1 > 90 Or s = -1
-                                more_window = adjust_rolling_index(last_filetime_loc + k1)
+                                more_window = adjust_rolling_index(sample_loc + k1)
                                 If left_sample - fbleft(more_window) > left_sample * 0.1 Then
                                     s = -1
                                 ElseIf left_sample - fbleft(more_window) < left_sample * -0.1 Then
@@ -2303,7 +2303,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
+                            more_window = adjust_rolling_index(sample_loc - window_len - k1)
                             If left_sample - fbleft(more_window) < left_sample * 0.1 Then
                                 int_test = -1
                             ElseIf left_sample - fbleft(more_window) > left_sample * -0.1 Then
@@ -2316,7 +2316,7 @@ Module digiflawfinder
                             k1 = 1
                             s = 0
                             Do Until k1 > 90 Or s = -1
-                                more_window = adjust_rolling_index(last_filetime_loc + k1)
+                                more_window = adjust_rolling_index(sample_loc + k1)
                                 If left_sample - fbleft(more_window) < left_sample * 0.1 Then
                                     s = -1
                                 ElseIf left_sample - fbleft(more_window) > left_sample * -0.1 Then
@@ -2399,7 +2399,7 @@ Module digiflawfinder
 
                 Else
 
-                    temp_sample = fbright(adjust_rolling_index(last_filetime_loc - i0))
+                    temp_sample = fbright(adjust_rolling_index(sample_loc - i0))
 
 
                     If Math.Abs(right_sample - temp_sample) > tolerance Then
@@ -2425,13 +2425,13 @@ Module digiflawfinder
 
             right_horz_cnt = right_horz_cnt + 1
             If right_horz_cnt = 1 Then
-                horz_right_j = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0) \ last_sample_rate
+                horz_right_j = CLng(sample_byte / 4.0 - window_len + 1.0) \ last_sample_rate
 
                 '
                 ' if sec_horz_tbl_occ... = 0 then this is 1st event for this tbl entry so set up first vals
                 '
                 If sec_horz_tbl_occ_right(horz_right_j) = 0 Then
-                    sec_horz_tbl_first_right(horz_right_j) = CLng(last_fileloc_time_byte / 4.0 - window_len + 1.0)
+                    sec_horz_tbl_first_right(horz_right_j) = CLng(sample_byte / 4.0 - window_len + 1.0)
                 End If
 
                 If Math.Abs(right_sample) > Math.Abs(sec_horz_tbl_max_right(horz_right_j)) Then
@@ -2455,7 +2455,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
+                            more_window = adjust_rolling_index(sample_loc - window_len - k1)
                             If right_sample - fbright(more_window) > right_sample * 0.1 Then
                                 int_test = -1
                             ElseIf right_sample - fbright(more_window) < right_sample * -0.1 Then
@@ -2468,7 +2468,7 @@ Module digiflawfinder
                             k1 = 1
                             s = 0
                             Do Until k1 > 90 Or s = -1
-                                more_window = adjust_rolling_index(last_filetime_loc + k1)
+                                more_window = adjust_rolling_index(sample_loc + k1)
                                 If right_sample - fbright(more_window) > right_sample * 0.1 Then
                                     s = -1
                                 ElseIf right_sample - fbright(more_window) < right_sample * -0.1 Then
@@ -2482,7 +2482,7 @@ Module digiflawfinder
                         k1 = 0
                         int_test = 0
                         Do Until k1 >= 50 Or int_test = -1
-                            more_window = adjust_rolling_index(last_filetime_loc - window_len - k1)
+                            more_window = adjust_rolling_index(sample_loc - window_len - k1)
                             If right_sample - fbright(more_window) < right_sample * 0.1 Then
                                 int_test = -1
                             ElseIf right_sample - fbright(more_window) > right_sample * -0.1 Then
@@ -2495,7 +2495,7 @@ Module digiflawfinder
                             k1 = 1
                             s = 0
                             Do Until k1 > 90 Or s = -1
-                                more_window = adjust_rolling_index(last_filetime_loc + k1)
+                                more_window = adjust_rolling_index(sample_loc + k1)
                                 If right_sample - fbright(more_window) < right_sample * 0.1 Then
                                     s = -1
                                 ElseIf right_sample - fbright(more_window) > right_sample * -0.1 Then
@@ -2538,8 +2538,8 @@ Module digiflawfinder
     ''' </summary>
     Sub process_verts()
 
-        Dim last_fileloc_time_byte As Long
-        Dim left_loc As Long
+        Dim sample_byte As Long
+        Dim sample_loc As Long
 
         Dim vert_max(3) As Long
         Dim vert_min(3) As Long
@@ -2559,31 +2559,31 @@ Module digiflawfinder
         Dim right_min_slope As Long
         Const mult As Double = 2.4
 
-        left_loc = adjust_rolling_index(fbcur - 1000)
-        last_fileloc_time_byte = fb_i - 4000
+        sample_loc = adjust_rolling_index(fbcur - 1000)
+        sample_byte = fb_i - 4000
 
 
         'this check is needed on certain occasions when processing multifile wav audio
 
-        If last_fileloc_time_byte <= 0 Then
+        If sample_byte <= 0 Then
             Exit Sub
         End If
 
         ' Skips the first sample of the stream and, during the flush, the last two.
-        If fb_i_last > 0 And last_fileloc_time_byte > fb_i_last - 8 Then
+        If fb_i_last > 0 And sample_byte > fb_i_last - 8 Then
             Exit Sub
         End If
 
         ' left_min_slope is the minimum slope and acceleration for a spike, scaled to the local
         ' level and never below 1000. Division binds before addition, so only the earlier sample is
         ' halved: levels of 10000 and 8000 give (10000 + 4000) * 0.3 = 4200.
-        left_min_slope = CLng((Math.Abs(fbleft(left_loc)) + Math.Abs(fbleft(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
+        left_min_slope = CLng((Math.Abs(fbleft(sample_loc)) + Math.Abs(fbleft(adjust_rolling_index(sample_loc - 1))) / 2) * 0.3)
 
         If left_min_slope < 1000 Then
             left_min_slope = 1000
         End If
 
-        right_min_slope = CLng((Math.Abs(fbright(left_loc)) + Math.Abs(fbright(adjust_rolling_index(left_loc - 1))) / 2) * 0.3)
+        right_min_slope = CLng((Math.Abs(fbright(sample_loc)) + Math.Abs(fbright(adjust_rolling_index(sample_loc - 1))) / 2) * 0.3)
 
         If right_min_slope < 1000 Then
             right_min_slope = 1000
@@ -2592,8 +2592,8 @@ Module digiflawfinder
         ' The test below needs |j| of at least 1000, with a and v at least left_min_slope (or
         ' right_min_slope) in the same direction and all three of one sign. v must also be larger in
         ' magnitude than the next sample's v, so only the steepest point of a jump qualifies.
-        left_j = fbleft_j(left_loc)
-        right_j = fbright_j(left_loc)
+        left_j = fbleft_j(sample_loc)
+        right_j = fbright_j(sample_loc)
 
 
         '
@@ -2602,12 +2602,12 @@ Module digiflawfinder
         ' ------------------------------
         '
 
-        If ((left_j <= -1000 And fbleft_a(left_loc) <= -left_min_slope And fbleft_v(left_loc) <= -left_min_slope) Or _
-            (left_j >= 1000 And fbleft_a(left_loc) >= left_min_slope And fbleft_v(left_loc) >= left_min_slope)) And _
-            ((fbleft_v(left_loc) > 0 And fbleft_a(left_loc) > 0 And fbleft_j(left_loc) > 0) Or _
-            (fbleft_v(left_loc) < 0 And fbleft_a(left_loc) < 0 And fbleft_j(left_loc) < 0)) And _
-            ((fbleft_v(left_loc) > 0 And fbleft_v(left_loc) > fbleft_v(adjust_rolling_index(left_loc + 1))) Or _
-            (fbleft_v(left_loc) < 0 And fbleft_v(left_loc) < fbleft_v(adjust_rolling_index(left_loc + 1)))) Then
+        If ((left_j <= -1000 And fbleft_a(sample_loc) <= -left_min_slope And fbleft_v(sample_loc) <= -left_min_slope) Or _
+            (left_j >= 1000 And fbleft_a(sample_loc) >= left_min_slope And fbleft_v(sample_loc) >= left_min_slope)) And _
+            ((fbleft_v(sample_loc) > 0 And fbleft_a(sample_loc) > 0 And fbleft_j(sample_loc) > 0) Or _
+            (fbleft_v(sample_loc) < 0 And fbleft_a(sample_loc) < 0 And fbleft_j(sample_loc) < 0)) And _
+            ((fbleft_v(sample_loc) > 0 And fbleft_v(sample_loc) > fbleft_v(adjust_rolling_index(sample_loc + 1))) Or _
+            (fbleft_v(sample_loc) < 0 And fbleft_v(sample_loc) < fbleft_v(adjust_rolling_index(sample_loc + 1)))) Then
 
             ' Each range starts inverted, so the first sample looked at sets both bounds.
             For hat = 0 To 3
@@ -2622,33 +2622,33 @@ Module digiflawfinder
 
             ' Spread of v, a and j over the 10 samples before the candidate.
             Do
-                If fbleft(adjust_rolling_index(left_loc - back_k)) > vert_max(0) Then
-                    vert_max(0) = fbleft(adjust_rolling_index(left_loc - back_k))
+                If fbleft(adjust_rolling_index(sample_loc - back_k)) > vert_max(0) Then
+                    vert_max(0) = fbleft(adjust_rolling_index(sample_loc - back_k))
                 End If
-                If fbleft(adjust_rolling_index(left_loc - back_k)) < vert_min(0) Then
-                    vert_min(0) = fbleft(adjust_rolling_index(left_loc - back_k))
-                End If
-
-                If fbleft_v(adjust_rolling_index(left_loc - back_k)) > vert_max(1) Then
-                    vert_max(1) = fbleft_v(adjust_rolling_index(left_loc - back_k))
-                End If
-                If fbleft_v(adjust_rolling_index(left_loc - back_k)) < vert_min(1) Then
-                    vert_min(1) = fbleft_v(adjust_rolling_index(left_loc - back_k))
+                If fbleft(adjust_rolling_index(sample_loc - back_k)) < vert_min(0) Then
+                    vert_min(0) = fbleft(adjust_rolling_index(sample_loc - back_k))
                 End If
 
-                If fbleft_a(adjust_rolling_index(left_loc - back_k)) > vert_max(2) Then
-                    vert_max(2) = fbleft_a(adjust_rolling_index(left_loc - back_k))
+                If fbleft_v(adjust_rolling_index(sample_loc - back_k)) > vert_max(1) Then
+                    vert_max(1) = fbleft_v(adjust_rolling_index(sample_loc - back_k))
                 End If
-                If fbleft_a(adjust_rolling_index(left_loc - back_k)) < vert_min(2) Then
-                    vert_min(2) = fbleft_a(adjust_rolling_index(left_loc - back_k))
-                End If
-
-                If fbleft_j(adjust_rolling_index(left_loc - back_k)) > vert_max(3) Then
-                    vert_max(3) = fbleft_j(adjust_rolling_index(left_loc - back_k))
+                If fbleft_v(adjust_rolling_index(sample_loc - back_k)) < vert_min(1) Then
+                    vert_min(1) = fbleft_v(adjust_rolling_index(sample_loc - back_k))
                 End If
 
-                If fbleft_j(adjust_rolling_index(left_loc - back_k)) < vert_min(3) Then
-                    vert_min(3) = fbleft_j(adjust_rolling_index(left_loc - back_k))
+                If fbleft_a(adjust_rolling_index(sample_loc - back_k)) > vert_max(2) Then
+                    vert_max(2) = fbleft_a(adjust_rolling_index(sample_loc - back_k))
+                End If
+                If fbleft_a(adjust_rolling_index(sample_loc - back_k)) < vert_min(2) Then
+                    vert_min(2) = fbleft_a(adjust_rolling_index(sample_loc - back_k))
+                End If
+
+                If fbleft_j(adjust_rolling_index(sample_loc - back_k)) > vert_max(3) Then
+                    vert_max(3) = fbleft_j(adjust_rolling_index(sample_loc - back_k))
+                End If
+
+                If fbleft_j(adjust_rolling_index(sample_loc - back_k)) < vert_min(3) Then
+                    vert_min(3) = fbleft_j(adjust_rolling_index(sample_loc - back_k))
                 End If
 
                 back_k = back_k + 1
@@ -2666,9 +2666,9 @@ Module digiflawfinder
             ' And binds tighter than Or, so each line is one range test. The sample is rejected if
             ' any one of v, a or j fits its widened range; only a sample that stands out on all
             ' three goes on.
-            If fbleft_v(left_loc) < vert_max_range(1) And fbleft_v(left_loc) > vert_min_range(1) _
-            Or fbleft_a(left_loc) < vert_max_range(2) And fbleft_a(left_loc) > vert_min_range(2) _
-            Or fbleft_j(left_loc) < vert_max_range(3) And fbleft_j(left_loc) > vert_min_range(3) Then
+            If fbleft_v(sample_loc) < vert_max_range(1) And fbleft_v(sample_loc) > vert_min_range(1) _
+            Or fbleft_a(sample_loc) < vert_max_range(2) And fbleft_a(sample_loc) > vert_min_range(2) _
+            Or fbleft_j(sample_loc) < vert_max_range(3) And fbleft_j(sample_loc) > vert_min_range(3) Then
                 is_vert = 0
             End If
 
@@ -2685,22 +2685,22 @@ Module digiflawfinder
                 ' The same test against the samples after the candidate: offsets 2 to 5 for v, 3
                 ' to 5 for a and 4 to 5 for j, because each offset is capped at 5.
                 Do
-                    If fbleft(adjust_rolling_index(left_loc + back_k) + 1) > vert_max(0) Then
-                        vert_max(0) = fbleft(adjust_rolling_index(left_loc + back_k + 1))
+                    If fbleft(adjust_rolling_index(sample_loc + back_k) + 1) > vert_max(0) Then
+                        vert_max(0) = fbleft(adjust_rolling_index(sample_loc + back_k + 1))
                     End If
-                    If fbleft(adjust_rolling_index(left_loc + back_k + 1)) < vert_min(0) Then
-                        vert_min(0) = fbleft(adjust_rolling_index(left_loc + back_k + 1))
+                    If fbleft(adjust_rolling_index(sample_loc + back_k + 1)) < vert_min(0) Then
+                        vert_min(0) = fbleft(adjust_rolling_index(sample_loc + back_k + 1))
                     End If
 
                     hat = back_k + 1
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbleft_v(adjust_rolling_index(left_loc + hat)) > vert_max(1) Then
-                        vert_max(1) = fbleft_v(adjust_rolling_index(left_loc + hat))
+                    If fbleft_v(adjust_rolling_index(sample_loc + hat)) > vert_max(1) Then
+                        vert_max(1) = fbleft_v(adjust_rolling_index(sample_loc + hat))
                     End If
-                    If fbleft_v(adjust_rolling_index(left_loc + hat)) < vert_min(1) Then
-                        vert_min(1) = fbleft_v(adjust_rolling_index(left_loc + hat))
+                    If fbleft_v(adjust_rolling_index(sample_loc + hat)) < vert_min(1) Then
+                        vert_min(1) = fbleft_v(adjust_rolling_index(sample_loc + hat))
                     End If
 
 
@@ -2708,23 +2708,23 @@ Module digiflawfinder
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbleft_a(adjust_rolling_index(left_loc + hat)) > vert_max(2) Then
-                        vert_max(2) = fbleft_a(adjust_rolling_index(left_loc + hat))
+                    If fbleft_a(adjust_rolling_index(sample_loc + hat)) > vert_max(2) Then
+                        vert_max(2) = fbleft_a(adjust_rolling_index(sample_loc + hat))
                     End If
-                    If fbleft_a(adjust_rolling_index(left_loc + hat)) < vert_min(2) Then
-                        vert_min(2) = fbleft_a(adjust_rolling_index(left_loc + hat))
+                    If fbleft_a(adjust_rolling_index(sample_loc + hat)) < vert_min(2) Then
+                        vert_min(2) = fbleft_a(adjust_rolling_index(sample_loc + hat))
                     End If
 
                     hat = back_k + 3
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbleft_j(adjust_rolling_index(left_loc + hat)) > vert_max(3) Then
-                        vert_max(3) = fbleft_j(adjust_rolling_index(left_loc + hat))
+                    If fbleft_j(adjust_rolling_index(sample_loc + hat)) > vert_max(3) Then
+                        vert_max(3) = fbleft_j(adjust_rolling_index(sample_loc + hat))
 
                     End If
-                    If fbleft_j(adjust_rolling_index(left_loc + hat)) < vert_min(3) Then
-                        vert_min(3) = fbleft_j(adjust_rolling_index(left_loc + hat))
+                    If fbleft_j(adjust_rolling_index(sample_loc + hat)) < vert_min(3) Then
+                        vert_min(3) = fbleft_j(adjust_rolling_index(sample_loc + hat))
 
                     End If
 
@@ -2739,9 +2739,9 @@ Module digiflawfinder
                 Next hat
 
 
-                If fbleft_v(left_loc) < vert_max_range(1) And fbleft_v(left_loc) > vert_min_range(1) _
-                Or fbleft_a(left_loc) < vert_max_range(2) And fbleft_a(left_loc) > vert_min_range(2) _
-                Or fbleft_j(left_loc) < vert_max_range(3) And fbleft_j(left_loc) > vert_min_range(3) Then
+                If fbleft_v(sample_loc) < vert_max_range(1) And fbleft_v(sample_loc) > vert_min_range(1) _
+                Or fbleft_a(sample_loc) < vert_max_range(2) And fbleft_a(sample_loc) > vert_min_range(2) _
+                Or fbleft_j(sample_loc) < vert_max_range(3) And fbleft_j(sample_loc) > vert_min_range(3) Then
                     is_vert = 0
                 End If
 
@@ -2756,10 +2756,10 @@ Module digiflawfinder
 
                     If left_vert_cnt = vert_repeat_sensitivity Then
 
-                        vert_left_j = CLng(last_fileloc_time_byte / 4.0 - vert_repeat_sensitivity + 1.0) \ last_sample_rate
+                        vert_left_j = CLng(sample_byte / 4.0 - vert_repeat_sensitivity + 1.0) \ last_sample_rate
 
                         If sec_vert_tbl_occ_left(vert_left_j) = 0 Then
-                            sec_vert_tbl_first_left(vert_left_j) = CLng(last_fileloc_time_byte / 4.0 - vert_repeat_sensitivity + 1.0)
+                            sec_vert_tbl_first_left(vert_left_j) = CLng(sample_byte / 4.0 - vert_repeat_sensitivity + 1.0)
                         End If
 
                         sec_vert_tbl_occ_left(vert_left_j) = sec_vert_tbl_occ_left(vert_left_j) + 1
@@ -2788,12 +2788,12 @@ Module digiflawfinder
         End If
 
 
-        If ((right_j <= -1000 And fbright_a(left_loc) <= -right_min_slope And fbright_v(left_loc) <= -right_min_slope) Or _
-            (right_j >= 1000 And fbright_a(left_loc) >= right_min_slope And fbright_v(left_loc) >= right_min_slope)) And _
-            ((fbright_v(left_loc) > 0 And fbright_a(left_loc) > 0 And fbright_j(left_loc) > 0) Or _
-            (fbright_v(left_loc) < 0 And fbright_a(left_loc) < 0 And fbright_j(left_loc) < 0)) And _
-            ((fbright_v(left_loc) > 0 And fbright_v(left_loc) > fbright_v(adjust_rolling_index(left_loc + 1))) Or _
-            (fbright_v(left_loc) < 0 And fbright_v(left_loc) < fbright_v(adjust_rolling_index(left_loc + 1)))) Then
+        If ((right_j <= -1000 And fbright_a(sample_loc) <= -right_min_slope And fbright_v(sample_loc) <= -right_min_slope) Or _
+            (right_j >= 1000 And fbright_a(sample_loc) >= right_min_slope And fbright_v(sample_loc) >= right_min_slope)) And _
+            ((fbright_v(sample_loc) > 0 And fbright_a(sample_loc) > 0 And fbright_j(sample_loc) > 0) Or _
+            (fbright_v(sample_loc) < 0 And fbright_a(sample_loc) < 0 And fbright_j(sample_loc) < 0)) And _
+            ((fbright_v(sample_loc) > 0 And fbright_v(sample_loc) > fbright_v(adjust_rolling_index(sample_loc + 1))) Or _
+            (fbright_v(sample_loc) < 0 And fbright_v(sample_loc) < fbright_v(adjust_rolling_index(sample_loc + 1)))) Then
 
             For hat = 0 To 3
                 vert_max(hat) = -20000000
@@ -2806,33 +2806,33 @@ Module digiflawfinder
             back_k = 1
 
             Do
-                If fbright(adjust_rolling_index(left_loc - back_k)) > vert_max(0) Then
-                    vert_max(0) = fbright(adjust_rolling_index(left_loc - back_k))
+                If fbright(adjust_rolling_index(sample_loc - back_k)) > vert_max(0) Then
+                    vert_max(0) = fbright(adjust_rolling_index(sample_loc - back_k))
                 End If
-                If fbright(adjust_rolling_index(left_loc - back_k)) < vert_min(0) Then
-                    vert_min(0) = fbright(adjust_rolling_index(left_loc - back_k))
-                End If
-
-                If fbright_v(adjust_rolling_index(left_loc - back_k)) > vert_max(1) Then
-                    vert_max(1) = fbright_v(adjust_rolling_index(left_loc - back_k))
-                End If
-                If fbright_v(adjust_rolling_index(left_loc - back_k)) < vert_min(1) Then
-                    vert_min(1) = fbright_v(adjust_rolling_index(left_loc - back_k))
+                If fbright(adjust_rolling_index(sample_loc - back_k)) < vert_min(0) Then
+                    vert_min(0) = fbright(adjust_rolling_index(sample_loc - back_k))
                 End If
 
-                If fbright_a(adjust_rolling_index(left_loc - back_k)) > vert_max(2) Then
-                    vert_max(2) = fbright_a(adjust_rolling_index(left_loc - back_k))
+                If fbright_v(adjust_rolling_index(sample_loc - back_k)) > vert_max(1) Then
+                    vert_max(1) = fbright_v(adjust_rolling_index(sample_loc - back_k))
                 End If
-                If fbright_a(adjust_rolling_index(left_loc - back_k)) < vert_min(2) Then
-                    vert_min(2) = fbright_a(adjust_rolling_index(left_loc - back_k))
-                End If
-
-                If fbright_j(adjust_rolling_index(left_loc - back_k)) > vert_max(3) Then
-                    vert_max(3) = fbright_j(adjust_rolling_index(left_loc - back_k))
+                If fbright_v(adjust_rolling_index(sample_loc - back_k)) < vert_min(1) Then
+                    vert_min(1) = fbright_v(adjust_rolling_index(sample_loc - back_k))
                 End If
 
-                If fbright_j(adjust_rolling_index(left_loc - back_k)) < vert_min(3) Then
-                    vert_min(3) = fbright_j(adjust_rolling_index(left_loc - back_k))
+                If fbright_a(adjust_rolling_index(sample_loc - back_k)) > vert_max(2) Then
+                    vert_max(2) = fbright_a(adjust_rolling_index(sample_loc - back_k))
+                End If
+                If fbright_a(adjust_rolling_index(sample_loc - back_k)) < vert_min(2) Then
+                    vert_min(2) = fbright_a(adjust_rolling_index(sample_loc - back_k))
+                End If
+
+                If fbright_j(adjust_rolling_index(sample_loc - back_k)) > vert_max(3) Then
+                    vert_max(3) = fbright_j(adjust_rolling_index(sample_loc - back_k))
+                End If
+
+                If fbright_j(adjust_rolling_index(sample_loc - back_k)) < vert_min(3) Then
+                    vert_min(3) = fbright_j(adjust_rolling_index(sample_loc - back_k))
                 End If
 
                 back_k = back_k + 1
@@ -2844,9 +2844,9 @@ Module digiflawfinder
                 vert_min_range(hat) = vert_min(hat) - (vert_range(hat) * mult)
             Next hat
 
-            If fbright_v(left_loc) < vert_max_range(1) And fbright_v(left_loc) > vert_min_range(1) _
-            Or fbright_a(left_loc) < vert_max_range(2) And fbright_a(left_loc) > vert_min_range(2) _
-            Or fbright_j(left_loc) < vert_max_range(3) And fbright_j(left_loc) > vert_min_range(3) Then
+            If fbright_v(sample_loc) < vert_max_range(1) And fbright_v(sample_loc) > vert_min_range(1) _
+            Or fbright_a(sample_loc) < vert_max_range(2) And fbright_a(sample_loc) > vert_min_range(2) _
+            Or fbright_j(sample_loc) < vert_max_range(3) And fbright_j(sample_loc) > vert_min_range(3) Then
                 is_vert = 0
             End If
 
@@ -2862,45 +2862,45 @@ Module digiflawfinder
                 back_k = 1
 
                 Do
-                    If fbright(adjust_rolling_index(left_loc + back_k) + 1) > vert_max(0) Then
-                        vert_max(0) = fbright(adjust_rolling_index(left_loc + back_k + 1))
+                    If fbright(adjust_rolling_index(sample_loc + back_k) + 1) > vert_max(0) Then
+                        vert_max(0) = fbright(adjust_rolling_index(sample_loc + back_k + 1))
                     End If
-                    If fbright(adjust_rolling_index(left_loc + back_k + 1)) < vert_min(0) Then
-                        vert_min(0) = fbright(adjust_rolling_index(left_loc + back_k + 1))
+                    If fbright(adjust_rolling_index(sample_loc + back_k + 1)) < vert_min(0) Then
+                        vert_min(0) = fbright(adjust_rolling_index(sample_loc + back_k + 1))
                     End If
 
                     hat = back_k + 1
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbright_v(adjust_rolling_index(left_loc + hat)) > vert_max(1) Then
-                        vert_max(1) = fbright_v(adjust_rolling_index(left_loc + hat))
+                    If fbright_v(adjust_rolling_index(sample_loc + hat)) > vert_max(1) Then
+                        vert_max(1) = fbright_v(adjust_rolling_index(sample_loc + hat))
                     End If
-                    If fbright_v(adjust_rolling_index(left_loc + hat)) < vert_min(1) Then
-                        vert_min(1) = fbright_v(adjust_rolling_index(left_loc + hat))
+                    If fbright_v(adjust_rolling_index(sample_loc + hat)) < vert_min(1) Then
+                        vert_min(1) = fbright_v(adjust_rolling_index(sample_loc + hat))
                     End If
 
                     hat = back_k + 2
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbright_a(adjust_rolling_index(left_loc + hat)) > vert_max(2) Then
-                        vert_max(2) = fbright_a(adjust_rolling_index(left_loc + hat))
+                    If fbright_a(adjust_rolling_index(sample_loc + hat)) > vert_max(2) Then
+                        vert_max(2) = fbright_a(adjust_rolling_index(sample_loc + hat))
                     End If
-                    If fbright_a(adjust_rolling_index(left_loc + hat)) < vert_min(2) Then
-                        vert_min(2) = fbright_a(adjust_rolling_index(left_loc + hat))
+                    If fbright_a(adjust_rolling_index(sample_loc + hat)) < vert_min(2) Then
+                        vert_min(2) = fbright_a(adjust_rolling_index(sample_loc + hat))
                     End If
 
                     hat = back_k + 3
                     If hat > 5 Then
                         hat = 5
                     End If
-                    If fbright_j(adjust_rolling_index(left_loc + hat)) > vert_max(3) Then
-                        vert_max(3) = fbright_j(adjust_rolling_index(left_loc + hat))
+                    If fbright_j(adjust_rolling_index(sample_loc + hat)) > vert_max(3) Then
+                        vert_max(3) = fbright_j(adjust_rolling_index(sample_loc + hat))
 
                     End If
-                    If fbright_j(adjust_rolling_index(left_loc + hat)) < vert_min(3) Then
-                        vert_min(3) = fbright_j(adjust_rolling_index(left_loc + hat))
+                    If fbright_j(adjust_rolling_index(sample_loc + hat)) < vert_min(3) Then
+                        vert_min(3) = fbright_j(adjust_rolling_index(sample_loc + hat))
 
                     End If
 
@@ -2913,9 +2913,9 @@ Module digiflawfinder
                     vert_min_range(hat) = vert_min(hat) - (vert_range(hat) * mult)
                 Next hat
 
-                If fbright_v(left_loc) < vert_max_range(1) And fbright_v(left_loc) > vert_min_range(1) _
-                Or fbright_a(left_loc) < vert_max_range(2) And fbright_a(left_loc) > vert_min_range(2) _
-                Or fbright_j(left_loc) < vert_max_range(3) And fbright_j(left_loc) > vert_min_range(3) Then
+                If fbright_v(sample_loc) < vert_max_range(1) And fbright_v(sample_loc) > vert_min_range(1) _
+                Or fbright_a(sample_loc) < vert_max_range(2) And fbright_a(sample_loc) > vert_min_range(2) _
+                Or fbright_j(sample_loc) < vert_max_range(3) And fbright_j(sample_loc) > vert_min_range(3) Then
                     is_vert = 0
                 End If
             End If
@@ -2925,10 +2925,10 @@ Module digiflawfinder
                 right_vert_cnt = right_vert_cnt + 1
                 If right_vert_cnt >= vert_repeat_sensitivity Then
                     If right_vert_cnt = vert_repeat_sensitivity Then
-                        vert_right_j = CLng(last_fileloc_time_byte / 4.0 - vert_repeat_sensitivity + 1.0) \ last_sample_rate
+                        vert_right_j = CLng(sample_byte / 4.0 - vert_repeat_sensitivity + 1.0) \ last_sample_rate
 
                         If sec_vert_tbl_occ_right(vert_right_j) = 0 Then
-                            sec_vert_tbl_first_right(vert_right_j) = CLng(last_fileloc_time_byte / 4.0 - vert_repeat_sensitivity + 1.0)
+                            sec_vert_tbl_first_right(vert_right_j) = CLng(sample_byte / 4.0 - vert_repeat_sensitivity + 1.0)
                         End If
 
                         sec_vert_tbl_occ_right(vert_right_j) = sec_vert_tbl_occ_right(vert_right_j) + 1
