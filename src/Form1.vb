@@ -152,7 +152,7 @@ Public Class Form1
     End Sub
     Private Sub clr_sel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles clr_sel.Click
         ' clear the selected files
-        Dim n As String
+        Dim n As Integer
         n = ListBox1.SelectedItems.Count - 1
         ' Removes the last selected row on each pass and re-reads the count, because each removal
         ' shrinks the selection. Removing the highest index leaves the lower selected indices in

@@ -378,7 +378,7 @@ Public Class Form2
     ''' Writes "type file id, id, file id; type ..." for marked rows. A new type segment starts
     ''' whenever the type differs from the previous marked row, so a type can appear twice.
     ''' </summary>
-    Private Sub NotepadToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubReportToolStripMenuItem.Click
+    Private Sub SubReportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubReportToolStripMenuItem.Click
         Dim i As Integer
         Dim s As String = ""
         Dim prev_grp_id As String = ""
