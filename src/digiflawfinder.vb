@@ -3065,7 +3065,7 @@ Module digiflawfinder
         Dim m As Integer
         Dim offset As Integer
         Dim temp_row(table_last_2 + 4) As Integer
-        Dim temp_text(3, 30) As String
+        Dim temp_text(3, g_html_table_width_max) As String
 
         br = New System.IO.StreamReader(fn)
         Form2.DataGridView1.Rows.Clear()
